@@ -29,8 +29,8 @@ Module DeltaModule
         Dim FileContent As String = ""
         For Each File As String In ListFiles
 
-            ' The extension comparison is case-sensitive.
-            If IO.Path.GetExtension(File) = ".mp3" Then
+            ' The extension is compared in lower case, so "Song.MP3" is taken too.
+            If LCase(IO.Path.GetExtension(File)) = ".mp3" Then
 
                 ' Single file...
                 If CheckTAG(File) = 1 Then
@@ -44,7 +44,7 @@ Module DeltaModule
                 Form1.tracks.Add(File)
                 TrackCount += 1
 
-            ElseIf IO.Path.GetExtension(File) = ".dltp" Then
+            ElseIf LCase(IO.Path.GetExtension(File)) = ".dltp" Then
 
                 ' Delta  Play List...
                 Using ListFile As New IO.StreamReader(File)
@@ -62,7 +62,7 @@ Module DeltaModule
                     Loop
                 End Using
 
-            ElseIf IO.Path.GetExtension(File) = ".m3u" Or IO.Path.GetExtension(File) = ".m3u8" Then
+            ElseIf LCase(IO.Path.GetExtension(File)) = ".m3u" Or LCase(IO.Path.GetExtension(File)) = ".m3u8" Then
 
                 ' Winamp Play List...
                 Using ListFile As New IO.StreamReader(File)

@@ -59,9 +59,9 @@ Public Class Form1
     End Sub
 
     Private Function CreateInputStream(ByVal fileName As String) As WaveStream
-        ' EndsWith here is case-sensitive, so ".MP3" takes the Throw branch. A new output device
-        ' replaces the old one before the reader is opened.
-        If fileName.EndsWith(".mp3") Then
+        ' EndsWith here ignores case, so ".MP3" is played too. A new output device replaces the old
+        ' one before the reader is opened.
+        If fileName.EndsWith(".mp3", StringComparison.OrdinalIgnoreCase) Then
             waveOutDevice = New WaveOutEvent()
             Dim readerStream As WaveStream = New Mp3FileReader(fileName)
             inputStream = New WaveChannel32(readerStream)
@@ -86,6 +86,7 @@ Public Class Form1
         ' End of track is detected only by polling every 500 ms. Repeat takes precedence over
         ' random, and with neither set, playback wraps from the last track to the first.
         If Timeline1.Time >= 1 Then
+            Dim endedStream As WaveStream = mainOutputStream
             If CheckBox1.Checked Then
                 ListBox1.SetSelected(ListBox1.SelectedIndex, True)
             ElseIf CheckBox2.Checked Then
@@ -100,6 +101,9 @@ Public Class Form1
                     ListBox1.SetSelected(ListBox1.SelectedIndex + 1, True)
                 End If
             End If
+            ' Under Mono, selecting the index that is already selected raises no
+            ' SelectedIndexChanged, so a track that follows itself is started again here.
+            If mainOutputStream Is endedStream Then ListBox1_SelectedIndexChanged(Nothing, Nothing)
         End If
     End Sub
 
@@ -113,7 +117,9 @@ Public Class Form1
             End If
         Catch ex As Exception
         End Try
-        If ListBox1.Items.Count > 0 Then
+        ' Under Mono, removing an item that is not selected raises this with SelectedIndex -1 first,
+        ' so the handler goes by SelectedIndex rather than Items.Count.
+        If ListBox1.SelectedIndex >= 0 Then
             Try
                 mainOutputStream = CreateInputStream(tracks.Item(ListBox1.SelectedIndex))
             Catch ex As Exception
@@ -129,15 +135,16 @@ Public Class Form1
             ' Each track gets a fresh stream, so the slider's current volume is reapplied here.
             volumeStream.Volume = VolumeControl1.Volume
             ' Button1 toggles on paused. Forcing True makes the click below always start playback
-            ' of the new track.
+            ' of the new track. Its handler is called directly: while a dialog is open, Mono disables
+            ' this window, and PerformClick on a disabled button does nothing.
             paused = True
-            Button1.PerformClick()
+            Button1_Click(Button1, EventArgs.Empty)
         End If
         If OBSNowPlayingToolStripMenuItem.Checked Then
-            ' Append is False, so the file holds only the current title. It holds "Null" when the
-            ' list is empty.
+            ' Append is False, so the file holds only the current title. It holds "Null" when no
+            ' track is selected.
             Using writer As System.IO.StreamWriter = New System.IO.StreamWriter(nowplaypath, False)
-                If ListBox1.Items.Count > 0 Then
+                If ListBox1.SelectedIndex >= 0 Then
                     writer.Write(ListBox1.SelectedItem.ToString)
                 Else
                     writer.Write("Null")
@@ -224,9 +231,9 @@ Public Class Form1
 
     Private Sub EraseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EraseToolStripMenuItem.Click
         ListBox1.Focus()
-        ' SendKeys.Send queues the keystroke, so DeleteMusic runs after this handler returns, not
-        ' during it.
-        SendKeys.Send("{DELETE}")
+        ' BeginInvoke queues the Delete key's work, so DeleteMusic runs after this handler (or the
+        ' Catch that clicks it) returns, not during it. SendKeys delivers no key under Mono.
+        BeginInvoke(Sub() DeleteMusic(ListBox1, New KeyEventArgs(Keys.Delete)))
     End Sub
 
     Private Sub RemoveAllTracksToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RemoveAllTracksToolStripMenuItem.Click
@@ -269,6 +276,7 @@ Public Class Form1
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         If Not waveOutDevice Is Nothing AndAlso Not mainOutputStream Is Nothing Then
+            Dim currentStream As WaveStream = mainOutputStream
             ' Within the first 3 s this goes to the previous track, wrapping to the last. After
             ' that it restarts the current track.
             If mainOutputStream.CurrentTime > TimeSpan.FromSeconds(3) Then
@@ -280,16 +288,21 @@ Public Class Form1
                     ListBox1.SetSelected(ListBox1.SelectedIndex - 1, True)
                 End If
             End If
+            ' Mono raises no SelectedIndexChanged for the index already selected.
+            If mainOutputStream Is currentStream Then ListBox1_SelectedIndexChanged(Nothing, Nothing)
         End If
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
         If Not waveOutDevice Is Nothing AndAlso Not mainOutputStream Is Nothing Then
+            Dim currentStream As WaveStream = mainOutputStream
             If ListBox1.SelectedIndex = ListBox1.Items.Count - 1 Then
                 ListBox1.SetSelected(0, True)
             Else
                 ListBox1.SetSelected(ListBox1.SelectedIndex + 1, True)
             End If
+            ' Mono raises no SelectedIndexChanged for the index already selected.
+            If mainOutputStream Is currentStream Then ListBox1_SelectedIndexChanged(Nothing, Nothing)
         End If
     End Sub
 
@@ -312,6 +325,10 @@ Public Class Form1
                 Label2.Text = String.Format("{0:00}:{1:00}", CInt(Math.Truncate(mainOutputStream.CurrentTime.TotalMinutes)), mainOutputStream.CurrentTime.Seconds)
             End If
         End If
+    End Sub
+
+    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
+        Me.Close()
     End Sub
 
     Private Sub RadioStreamToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RadioStreamToolStripMenuItem.Click
