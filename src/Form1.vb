@@ -417,9 +417,12 @@ Public Class Form1
             webrequest = Net.WebRequest.Create("http://updates.example/wp-custom/softwares/Delta%20Player/version")
             webrespone = webrequest.GetResponse
             content = New IO.StreamReader(webrespone.GetResponseStream())
-            ' This compares strings, not numbers, so it orders by characters. For example, "99"
-            ' sorts above "102". Any trailing characters in the response also count.
-            If content.ReadToEnd > version Then
+            Dim latest As Integer = CInt(content.ReadToEnd)
+            ' Mono lets the connection go only when the response is closed, and holds two at most.
+            webrespone.Close()
+            ' This compares numbers, so "99" is older than "102", and the line break that ends the
+            ' response does not count.
+            If latest > CInt(version) Then
                 If MsgBox("A update has been found, do you want to go on the Player page to download it ?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "Update Found") = vbYes Then
                     Process.Start("http://updates.example/delta-player/")
                 End If
