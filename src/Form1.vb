@@ -222,11 +222,20 @@ Public Class Form1
                     ListBox1.SetSelected(ListBox1.SelectedIndex + 1, True)
                     tracks.RemoveAt(ListBox1.SelectedIndex - 1)
                     ListBox1.Items.RemoveAt(ListBox1.SelectedIndex - 1)
+                    ' Under Mono, this removal raises the handler while the removed title still stands
+                    ' at the new index, so it is called again to write the playing title.
+                    ListBox1_SelectedIndexChanged(Nothing, Nothing)
                 End If
             Else
                 Me.RemoveAllTracksToolStripMenuItem.PerformClick()
             End If
         End If
+    End Sub
+
+    Private Sub ListBox1_MouseDown(sender As Object, e As MouseEventArgs) Handles ListBox1.MouseDown
+        ' After a dialog closes, Mono leaves no control with the keyboard and a click on the list
+        ' doesn't give it back, so the Delete key would not arrive.
+        ListBox1.Focus()
     End Sub
 
     Private Sub EraseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EraseToolStripMenuItem.Click

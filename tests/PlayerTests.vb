@@ -181,19 +181,29 @@ Public Class PlayerTests
             End Sub)
     End Sub
 
+    Private Sub ClickRow(window As Form1, index As Integer)
+        Dim row As Drawing.Point = window.ListBox1.PointToScreen(window.ListBox1.GetItemRectangle(index).Location + New Drawing.Size(20, 5))
+        Process.Start("xdotool", String.Format("mousemove {0} {1} click 1", row.X, row.Y)).WaitForExit()
+        WaitUntil(Function() window.ListBox1.SelectedIndex = index)
+    End Sub
+
     <Fact>
     Public Sub RemoveCurrentTrackTheDeleteKeyAndRemoveAllTracks()
         Run(Sub()
                 Dim one As String = Copy("v1.mp3"), two As String = Copy("v2.mp3"), three As String = Copy("plain.mp3")
                 Dim nowPlaying As String = Scratch("now.txt")
                 Dim window As Form1 = Player(one, two, three)
+                ClickRow(window, 0)
                 AnswerFileDialog(nowPlaying, 1, Sub() window.OBSNowPlayingToolStripMenuItem.PerformClick())
-                window.ListBox1.SetSelected(1, True)
-                ' Neither shows a message: Run fails the test on one.
-                window.EraseToolStripMenuItem.PerformClick()
+                ' After the dialog, a click on a track and the Delete key, through X as a user does.
+                ClickRow(window, 1)
+                PressKeys("Delete")
                 WaitUntil(Function() window.tracks.Count = 2)
                 Assert.Equal({one, three}, window.tracks)
-                Raise(window.ListBox1, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                Assert.Equal("plain", File.ReadAllText(nowPlaying))
+                ' Neither shows a message: Run fails the test on one.
+                window.EraseToolStripMenuItem.PerformClick()
+                WaitUntil(Function() window.tracks.Count = 1)
                 Assert.Equal({TitleOne}, window.ListBox1.Items.Cast(Of String))
                 Assert.Equal({one}, window.tracks)
                 Assert.Equal("║", window.Button1.Text)
