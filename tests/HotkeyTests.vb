@@ -19,6 +19,8 @@ Public Class HotkeyTests
                     WaitUntil(Function() window.CheckBox1.Checked)
                     PressKeys("shift+Down")
                     WaitUntil(Function() window.CheckBox2.Checked)
+                    ' The player saw Shift go down before the hotkey, and must see it go up too.
+                    WaitUntil(Function() Control.ModifierKeys = Keys.None, 1)
                 Finally
                     window.DeactivateHotkeysToolStripMenuItem.PerformClick()
                 End Try

@@ -117,8 +117,12 @@ static void *listen_keys(void *unused)
 		while (XPending(display)) {
 			XEvent ev;
 			XNextEvent(display, &ev);
-			if (ev.type == KeyPress)
-				post_hotkey(ev.xkey.keycode, ev.xkey.state);
+			if (ev.type != KeyPress)
+				continue;
+			/* The press started a grab of the whole keyboard. Ended now, the releases reach the
+			 * player as on Windows, which would else keep the modifier down. */
+			XUngrabKeyboard(display, ev.xkey.time);
+			post_hotkey(ev.xkey.keycode, ev.xkey.state);
 		}
 		poll(&fd, 1, 100);
 	}
