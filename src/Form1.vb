@@ -233,8 +233,8 @@ Public Class Form1
     End Sub
 
     Private Sub ListBox1_MouseDown(sender As Object, e As MouseEventArgs) Handles ListBox1.MouseDown
-        ' After a dialog closes, Mono leaves no control with the keyboard and a click on the list
-        ' doesn't give it back, so the Delete key would not arrive.
+        ' After a dialog closes, Mono leaves no control with the keyboard, and a click doesn't give it
+        ' back to the list that had it, so the Delete key would not arrive.
         ListBox1.Focus()
     End Sub
 

@@ -119,8 +119,8 @@ static void *listen_keys(void *unused)
 			XNextEvent(display, &ev);
 			if (ev.type != KeyPress)
 				continue;
-			/* The press started a grab of the whole keyboard. Ended now, the releases reach the
-			 * player as on Windows, which would else keep the modifier down. */
+			/* The press started a grab of the whole keyboard. Ending it lets the releases reach
+			 * the player, as on Windows; else the player would think the modifier still down. */
 			XUngrabKeyboard(display, ev.xkey.time);
 			post_hotkey(ev.xkey.keycode, ev.xkey.state);
 		}
