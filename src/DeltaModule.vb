@@ -124,6 +124,9 @@ Module DeltaModule
     Public Function CheckTAG(ByVal f_path As String) As Byte
         Dim tagsig As String = New String(ControlChars.NullChar, 3)
         Dim id3v2 As String = New String(ControlChars.NullChar, 3)
+        ' A track that was moved or deleted, or a blank playlist line, has no TAG. It is listed by its
+        ' name, and reported when it is played.
+        If Not IO.File.Exists(f_path) Then Return 0
         ' File number 42 is shared with GetTAG, so each function closes it before returning.
         FileOpen(42, f_path, OpenMode.Binary, OpenAccess.Read, OpenShare.LockWrite)
         ' A file shorter than 128 bytes cannot hold an ID3v1 trailer, and its start is not checked

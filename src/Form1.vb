@@ -59,9 +59,10 @@ Public Class Form1
     End Sub
 
     Private Function CreateInputStream(ByVal fileName As String) As WaveStream
-        ' EndsWith here ignores case, so ".MP3" is played too. A new output device replaces the old
-        ' one before the reader is opened.
+        ' EndsWith here ignores case, so ".MP3" is played too. The old output device is disposed and
+        ' a new one replaces it before the reader is opened.
         If fileName.EndsWith(".mp3", StringComparison.OrdinalIgnoreCase) Then
+            If Not waveOutDevice Is Nothing Then waveOutDevice.Dispose()
             waveOutDevice = New WaveOutEvent()
             Dim readerStream As WaveStream = New Mp3FileReader(fileName)
             inputStream = New WaveChannel32(readerStream)
@@ -212,7 +213,7 @@ Public Class Form1
     ''' Items shifts SelectedIndex.
     ''' </summary>
     Private Sub DeleteMusic(sender As Object, e As KeyEventArgs) Handles Me.KeyDown, ListBox1.KeyDown
-        If (e.KeyCode = Keys.Delete) And (ListBox1.Items.Count > 0) Then
+        If (e.KeyCode = Keys.Delete) And (ListBox1.SelectedIndex >= 0) Then
             If ListBox1.Items.Count > 1 Then
                 If ListBox1.SelectedIndex = ListBox1.Items.Count - 1 Then
                     ListBox1.SetSelected(ListBox1.SelectedIndex - 1, True)
@@ -221,10 +222,14 @@ Public Class Form1
                 Else
                     ListBox1.SetSelected(ListBox1.SelectedIndex + 1, True)
                     tracks.RemoveAt(ListBox1.SelectedIndex - 1)
+                    ' Under Mono, a removal moves the selection only off the last item, and raises the handler
+                    ' for it, which would start the track again. The handler is off while the item goes, and
+                    ' the track that plays is selected at its new index, as on Windows.
+                    Dim playing As Integer = ListBox1.SelectedIndex - 1
+                    RemoveHandler ListBox1.SelectedIndexChanged, AddressOf ListBox1_SelectedIndexChanged
                     ListBox1.Items.RemoveAt(ListBox1.SelectedIndex - 1)
-                    ' Under Mono, this removal raises the handler while the removed title still stands
-                    ' at the new index, so it is called again to write the playing title.
-                    ListBox1_SelectedIndexChanged(Nothing, Nothing)
+                    ListBox1.SetSelected(playing, True)
+                    AddHandler ListBox1.SelectedIndexChanged, AddressOf ListBox1_SelectedIndexChanged
                 End If
             Else
                 Me.RemoveAllTracksToolStripMenuItem.PerformClick()
@@ -347,31 +352,43 @@ Public Class Form1
 #Region "Extension Register"
 
     Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
-        My.Computer.Registry.ClassesRoot.CreateSubKey(".dltp").SetValue("", "dltp", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp").SetValue("", "ΔPlaylist", Microsoft.Win32.RegistryValueKind.String)
-        ' The quotes keep paths with spaces intact, and %l passes the long file name. No exception
-        ' is caught here if the registry write fails.
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp\shell\open\command").SetValue("", """" & Application.ExecutablePath & """ ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp\DefaultIcon").SetValue("", """" & Application.ExecutablePath & """,0", Microsoft.Win32.RegistryValueKind.String)
+        Try
+            My.Computer.Registry.ClassesRoot.CreateSubKey(".dltp").SetValue("", "dltp", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp").SetValue("", "ΔPlaylist", Microsoft.Win32.RegistryValueKind.String)
+            ' The quotes keep paths with spaces intact, and %l passes the long file name.
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp\shell\open\command").SetValue("", """" & Application.ExecutablePath & """ ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp\DefaultIcon").SetValue("", """" & Application.ExecutablePath & """,0", Microsoft.Win32.RegistryValueKind.String)
+        Catch ex As Exception
+            ' Only an administrator may write the classes of every user.
+            MsgBox("Impossible to associate the extensions, please run Delta Player as administrator!", MsgBoxStyle.Critical, "Error")
+        End Try
     End Sub
 
     Private Sub MP3ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MP3ToolStripMenuItem.Click
-        ' This replaces whatever program .mp3 was associated with before.
-        My.Computer.Registry.ClassesRoot.CreateSubKey(".mp3").SetValue("", "dltp.MP3", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.MP3").SetValue("", "MP3 file", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.MP3\shell\open\command").SetValue("", """" & Application.ExecutablePath & """ ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.MP3\DefaultIcon").SetValue("", """" & Application.ExecutablePath & """,0", Microsoft.Win32.RegistryValueKind.String)
+        Try
+            ' This replaces whatever program .mp3 was associated with before.
+            My.Computer.Registry.ClassesRoot.CreateSubKey(".mp3").SetValue("", "dltp.MP3", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.MP3").SetValue("", "MP3 file", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.MP3\shell\open\command").SetValue("", """" & Application.ExecutablePath & """ ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.MP3\DefaultIcon").SetValue("", """" & Application.ExecutablePath & """,0", Microsoft.Win32.RegistryValueKind.String)
+        Catch ex As Exception
+            MsgBox("Impossible to associate the extensions, please run Delta Player as administrator!", MsgBoxStyle.Critical, "Error")
+        End Try
     End Sub
 
     Private Sub M3UM3U8ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles M3UM3U8ToolStripMenuItem.Click
-        My.Computer.Registry.ClassesRoot.CreateSubKey(".m3u").SetValue("", "dltp.M3U", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U").SetValue("", "M3U playlist", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U\shell\open\command").SetValue("", """" & Application.ExecutablePath & """ ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U\DefaultIcon").SetValue("", """" & Application.ExecutablePath & """,0", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey(".m3u8").SetValue("", "dltp.M3U8", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U8").SetValue("", "M3U8 playlist", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U8\shell\open\command").SetValue("", """" & Application.ExecutablePath & """ ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
-        My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U8\DefaultIcon").SetValue("", """" & Application.ExecutablePath & """,0", Microsoft.Win32.RegistryValueKind.String)
+        Try
+            My.Computer.Registry.ClassesRoot.CreateSubKey(".m3u").SetValue("", "dltp.M3U", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U").SetValue("", "M3U playlist", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U\shell\open\command").SetValue("", """" & Application.ExecutablePath & """ ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U\DefaultIcon").SetValue("", """" & Application.ExecutablePath & """,0", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey(".m3u8").SetValue("", "dltp.M3U8", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U8").SetValue("", "M3U8 playlist", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U8\shell\open\command").SetValue("", """" & Application.ExecutablePath & """ ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey("dltp.M3U8\DefaultIcon").SetValue("", """" & Application.ExecutablePath & """,0", Microsoft.Win32.RegistryValueKind.String)
+        Catch ex As Exception
+            MsgBox("Impossible to associate the extensions, please run Delta Player as administrator!", MsgBoxStyle.Critical, "Error")
+        End Try
     End Sub
 
 #End Region
@@ -426,12 +443,13 @@ Public Class Form1
             webrequest = Net.WebRequest.Create("http://updates.example/wp-custom/softwares/Delta%20Player/version")
             webrespone = webrequest.GetResponse
             content = New IO.StreamReader(webrespone.GetResponseStream())
-            Dim latest As Integer = CInt(content.ReadToEnd)
-            ' Mono lets the connection go only when the response is closed, and holds two at most.
+            Dim latest As String = content.ReadToEnd
+            ' Mono lets the connection go only when the response is closed, and holds two at most, so it
+            ' is closed as soon as the reply is read, a number or not.
             webrespone.Close()
             ' This compares numbers, so "99" is older than "102", and the line break that ends the
             ' response does not count.
-            If latest > CInt(version) Then
+            If CInt(latest) > CInt(version) Then
                 If MsgBox("A update has been found, do you want to go on the Player page to download it ?", MsgBoxStyle.Information + MsgBoxStyle.YesNo, "Update Found") = vbYes Then
                     Process.Start("http://updates.example/delta-player/")
                 End If

@@ -59,7 +59,7 @@ Public Class Form2
 
     Private Sub StopStream()
         bufferedProvider = Nothing
-        If Not waveOutDevice Is Nothing Then waveOutDevice.Stop()
+        If Not waveOutDevice Is Nothing Then waveOutDevice.Dispose()
         waveOutDevice = Nothing
         ' Aborting closes the connection, and a read waiting on it ends.
         If Not webrequest Is Nothing Then webrequest.Abort()

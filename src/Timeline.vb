@@ -23,8 +23,11 @@ Public Class Timeline
 	''' </summary>
 	Protected Overloads Overrides Sub OnPaint(ByVal pe As System.Windows.Forms.PaintEventArgs)
 		pe.Graphics.DrawRectangle(Pens.Black, 0, 0, Me.Width - 1, Me.Height - 1)
-		pe.Graphics.FillRectangle(New SolidBrush(Me.Color), 1, 1, CInt(Math.Truncate(CDbl((((Me.Width - 2) * Me.Time))))), Me.Height - 2)
-		pe.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.FromArgb(40, System.Drawing.Color.White)), 1, Me.Height - 6, CInt(Math.Truncate(CDbl((((Me.Width - 2) * Me.Time))))), 5)
+		Using fill As New SolidBrush(Me.Color), strip As New SolidBrush(System.Drawing.Color.FromArgb(40, System.Drawing.Color.White))
+			pe.Graphics.FillRectangle(fill, 1, 1, CInt(Math.Truncate(CDbl((((Me.Width - 2) * Me.Time))))), Me.Height - 2)
+			pe.Graphics.FillRectangle(strip, 1, Me.Height - 6, CInt(Math.Truncate(CDbl((((Me.Width - 2) * Me.Time))))), 5)
+		End Using
+		MyBase.OnPaint(pe)
 	End Sub
 
 	''' <summary>
@@ -87,6 +90,7 @@ Public Class Timeline
 		End Get
 		Set(ByVal Value As Color)
 			Me._color = Value
+			Invalidate()
 		End Set
 	End Property
 End Class

@@ -22,14 +22,16 @@ Public Class VolumeControl
 	''' The fill uses the inner width, so 96 wide at 0.5 fills 47 px.
 	''' </summary>
 	Protected Overloads Overrides Sub OnPaint(ByVal pe As System.Windows.Forms.PaintEventArgs)
-		Dim stringFormat As New StringFormat()
-		stringFormat.LineAlignment = StringAlignment.Center
-		stringFormat.Alignment = StringAlignment.Center
+		Using stringFormat As New StringFormat(), fill As New SolidBrush(Me.Color)
+			stringFormat.LineAlignment = StringAlignment.Center
+			stringFormat.Alignment = StringAlignment.Center
 
-		pe.Graphics.DrawRectangle(Pens.Black, 0, 0, Me.Width - 1, Me.Height - 1)
+			pe.Graphics.DrawRectangle(Pens.Black, 0, 0, Me.Width - 1, Me.Height - 1)
 
-		pe.Graphics.FillRectangle(New SolidBrush(Me.Color), 1, 1, CInt(Math.Truncate(CDbl((((Me.Width - 2) * Me.Volume))))), Me.Height - 2)
-		pe.Graphics.DrawString(CStr(CInt(CSng((Me.Volume * 100.0F)))) & "%", Me.Font, Brushes.Black, CType(Me.ClientRectangle, RectangleF), stringFormat)
+			pe.Graphics.FillRectangle(fill, 1, 1, CInt(Math.Truncate(CDbl((((Me.Width - 2) * Me.Volume))))), Me.Height - 2)
+			pe.Graphics.DrawString(CStr(CInt(CSng((Me.Volume * 100.0F)))) & "%", Me.Font, Brushes.Black, CType(Me.ClientRectangle, RectangleF), stringFormat)
+		End Using
+		MyBase.OnPaint(pe)
 	End Sub
 
 
@@ -95,6 +97,7 @@ Public Class VolumeControl
 		End Get
 		Set(ByVal Value As Color)
 			Me._color = Value
+			Invalidate()
 		End Set
 	End Property
 End Class

@@ -62,17 +62,18 @@ Public Class PlayerTests
                 Dim plain As String = Copy("plain.mp3", "My Song.Mp3")
                 Dim drivePath As String = Copy("v1.mp3", "C:\Music\v1.mp3")
                 Dim dltp As String = Path.Combine(Path.GetDirectoryName(plain), "List.DLTP")
-                File.WriteAllLines(dltp, {Copy("v2.mp3")})
+                ' A track moved away with its folder, and a blank line: each is listed by its name.
+                File.WriteAllLines(dltp, {Path.Combine(Scratch("Gone"), "Moved.mp3"), "", Copy("v2.mp3")})
                 Dim m3u As String = Path.Combine(Path.GetDirectoryName(plain), "list.m3u")
                 File.WriteAllLines(m3u, {"#EXTM3U", "#EXTINF:0,Artist - Title", "relative.mp3", drivePath})
                 Dim window As Form1 = Player(Copy("v1.mp3"), plain, dltp, m3u, Copy("v1.mp3", "notes.txt"))
                 ' ID3v1, none (the file name), ID3v2 from the .dltp, ID3v1 from the .m3u's drive path.
-                Assert.Equal({TitleOne, "My Song", TitleTwo, TitleOne}, window.ListBox1.Items.Cast(Of String))
-                Assert.Equal(drivePath, window.tracks(3))
-                Assert.Equal(4, window.tracks.Count)
+                Assert.Equal({TitleOne, "My Song", "Moved", "", TitleTwo, TitleOne}, window.ListBox1.Items.Cast(Of String))
+                Assert.Equal(drivePath, window.tracks(5))
+                Assert.Equal(6, window.tracks.Count)
                 ' The first track added by the call is selected.
                 OpenFiles({plain})
-                Assert.Equal(4, window.ListBox1.SelectedIndex)
+                Assert.Equal(6, window.ListBox1.SelectedIndex)
             End Sub)
     End Sub
 
@@ -193,6 +194,10 @@ Public Class PlayerTests
                 Dim one As String = Copy("v1.mp3"), two As String = Copy("v2.mp3"), three As String = Copy("plain.mp3")
                 Dim nowPlaying As String = Scratch("now.txt")
                 Dim window As Form1 = Player(one, two, three)
+                ' With no track selected, the Delete key removes nothing.
+                window.ListBox1.ClearSelected()
+                Raise(window.ListBox1, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                Assert.Equal({one, two, three}, window.tracks)
                 ClickRow(window, 0)
                 AnswerFileDialog(nowPlaying, 1, Sub() window.OBSNowPlayingToolStripMenuItem.PerformClick())
                 ' After the dialog, a click on a track and the Delete key, through X as a user does.
@@ -219,15 +224,17 @@ Public Class PlayerTests
         Run(Sub()
                 Dim bad As String = Scratch("bad.mp3")
                 File.WriteAllText(bad, "This is not an MP3 file, whatever its name says.")
-                Dim window As Form1 = Player(Copy("v1.mp3"), Copy("v2.mp3"))
+                Dim window As Form1 = Player(Copy("v1.mp3"))
+                ' Two in a row, with a track after them: each is reported once, and only they go.
                 Dim messages As List(Of String) = Answer(DialogResult.OK, Sub()
-                                                                              OpenFiles({bad})
+                                                                              OpenFiles({bad, bad, Copy("v2.mp3")})
                                                                               WaitUntil(Function() window.tracks.Count = 2)
                                                                               Pump(0.5)
                                                                           End Sub)
-                Assert.Equal({CantPlay}, messages)
+                Assert.Equal({CantPlay, CantPlay}, messages)
                 Assert.DoesNotContain(bad, window.tracks)
-                Assert.Equal(2, window.ListBox1.Items.Count)
+                Assert.Equal({TitleOne, TitleTwo}, window.ListBox1.Items.Cast(Of String))
+                Assert.Equal(TitleTwo, window.ListBox1.SelectedItem)
             End Sub)
     End Sub
 
@@ -257,14 +264,25 @@ Public Class PlayerTests
             End Sub)
     End Sub
 
+    Private Declare Function seteuid Lib "libc" (uid As Integer) As Integer
+
     <Fact>
     Public Sub AssociatesTheExtensions()
         Run(Sub()
                 Dim window As Form1 = Player()
+                Dim classes As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot
+                ' A user who is not an administrator (here "nobody") is told so, and nothing is written.
+                classes.DeleteSubKeyTree(".mp3", False)
+                seteuid(65534)
+                Try
+                    Assert.Equal({"Impossible to associate the extensions, please run Delta Player as administrator!"}, Answer(DialogResult.OK, Sub() window.MP3ToolStripMenuItem.PerformClick()))
+                Finally
+                    seteuid(0)
+                End Try
+                Assert.Null(classes.OpenSubKey(".mp3"))
                 window.ToolStripMenuItem1.PerformClick()
                 window.MP3ToolStripMenuItem.PerformClick()
                 window.M3UM3U8ToolStripMenuItem.PerformClick()
-                Dim classes As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot
                 Assert.Equal("dltp", classes.OpenSubKey(".dltp").GetValue(""))
                 Assert.Equal("dltp.MP3", classes.OpenSubKey(".mp3").GetValue(""))
                 Assert.Equal("dltp.M3U", classes.OpenSubKey(".m3u").GetValue(""))
