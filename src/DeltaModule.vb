@@ -16,9 +16,9 @@ Module DeltaModule
     Public sRepeat As String = "Up"
     Public sRandom As String = "Down"
     ''' <summary>
-    ''' &amp;H4 is MOD_SFT, so by default the shortcuts are Shift plus the key.
+    ''' By default the shortcuts are Shift plus the key.
     ''' </summary>
-    Public Modifier As Integer = &H4
+    Public Modifier As Integer = MOD_SFT
     ' ****************************************************************************************************************************************'
 #Region "A file is a track or a playlist and track(s) have to open in list..."
     Sub OpenFiles(ListFiles() As String)

@@ -27,9 +27,9 @@ Public Class Form1
     Dim timemousedown As Boolean = False
 
     Protected Overrides Sub WndProc(ByRef m As Message)
-        ' &H312 is WM_HOTKEY. WParam carries the id given at registration, so these cases must
-        ' match the ids unregistered in DeactivateHotkeysToolStripMenuItem_Click.
-        If (m.Msg = &H312) Then
+        ' WParam carries the id given at registration, so these cases must match the ids
+        ' unregistered in DeactivateHotkeysToolStripMenuItem_Click.
+        If (m.Msg = WM_HOTKEY) Then
             Select Case m.WParam.ToString
                 Case "421"
                     Button1.PerformClick()
