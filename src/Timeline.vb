@@ -36,14 +36,14 @@ Public Class Timeline
 	''' </summary>
 	Protected Overloads Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
 		If e.Button = MouseButtons.Left Then
-			SetVolumeFromMouse(e.X)
+			SetTimeFromMouse(e.X)
 		End If
 
 		MyBase.OnMouseMove(e)
 	End Sub
 
 	Protected Overloads Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
-		SetVolumeFromMouse(e.X)
+		SetTimeFromMouse(e.X)
 
 		MyBase.OnMouseDown(e)
 	End Sub
@@ -52,7 +52,7 @@ Public Class Timeline
 	''' x past the right edge gives a ratio above 1, which the setter clamps. For example, x 160 on
 	''' a 320-wide bar gives 0.5.
 	''' </summary>
-	Private Sub SetVolumeFromMouse(ByVal x As Integer)
+	Private Sub SetTimeFromMouse(ByVal x As Integer)
 		If x <= 0 Then
 			Me.Time = 0
 		Else
