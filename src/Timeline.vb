@@ -24,8 +24,8 @@ Public Class Timeline
 	Protected Overloads Overrides Sub OnPaint(ByVal pe As System.Windows.Forms.PaintEventArgs)
 		pe.Graphics.DrawRectangle(Pens.Black, 0, 0, Me.Width - 1, Me.Height - 1)
 		Using fill As New SolidBrush(Me.Color), strip As New SolidBrush(System.Drawing.Color.FromArgb(40, System.Drawing.Color.White))
-			pe.Graphics.FillRectangle(fill, 1, 1, CInt(Math.Truncate(CDbl((((Me.Width - 2) * Me.Time))))), Me.Height - 2)
-			pe.Graphics.FillRectangle(strip, 1, Me.Height - 6, CInt(Math.Truncate(CDbl((((Me.Width - 2) * Me.Time))))), 5)
+			pe.Graphics.FillRectangle(fill, 1, 1, CInt(Math.Truncate((Me.Width - 2) * Me.Time)), Me.Height - 2)
+			pe.Graphics.FillRectangle(strip, 1, Me.Height - 6, CInt(Math.Truncate((Me.Width - 2) * Me.Time)), 5)
 		End Using
 		MyBase.OnPaint(pe)
 	End Sub
@@ -56,11 +56,11 @@ Public Class Timeline
 		If x <= 0 Then
 			Me.Time = 0
 		Else
-			Me.Time = CSng((CDbl(x) / CDbl(Me.Width)))
+			Me.Time = CSng(x / Me.Width)
 		End If
 	End Sub
 
-	<DefaultValue(CSng(1.0F))> _
+	<DefaultValue(1.0F)> _
 	Public Property Time() As Single
 		Get
 			Return m_time

@@ -28,8 +28,8 @@ Public Class VolumeControl
 
 			pe.Graphics.DrawRectangle(Pens.Black, 0, 0, Me.Width - 1, Me.Height - 1)
 
-			pe.Graphics.FillRectangle(fill, 1, 1, CInt(Math.Truncate(CDbl((((Me.Width - 2) * Me.Volume))))), Me.Height - 2)
-			pe.Graphics.DrawString(CStr(CInt(CSng((Me.Volume * 100.0F)))) & "%", Me.Font, Brushes.Black, CType(Me.ClientRectangle, RectangleF), stringFormat)
+			pe.Graphics.FillRectangle(fill, 1, 1, CInt(Math.Truncate((Me.Width - 2) * Me.Volume)), Me.Height - 2)
+			pe.Graphics.DrawString(CStr(CInt(Me.Volume * 100.0F)) & "%", Me.Font, Brushes.Black, Me.ClientRectangle, stringFormat)
 		End Using
 		MyBase.OnPaint(pe)
 	End Sub
@@ -63,11 +63,11 @@ Public Class VolumeControl
 		If x <= 0 Then
 			Me.Volume = 0
 		Else
-			Me.Volume = CSng((CDbl(x) / CDbl(Me.Width)))
+			Me.Volume = CSng(x / Me.Width)
 		End If
 	End Sub
 
-	<DefaultValue(CSng(1.0F))> _
+	<DefaultValue(1.0F)> _
 	Public Property Volume() As Single
 		Get
 			Return m_volume
