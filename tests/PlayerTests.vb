@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' The jobs of Form1, run on the program's own Form1 through its controls.
+''' What Form1 does, run on the program's own Form1 through its controls.
 ''' </summary>
 Public Class PlayerTests
 
